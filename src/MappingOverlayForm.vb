@@ -533,7 +533,7 @@ Public Class MappingOverlayForm
             Dim active As Boolean = IsActive(box.Part)
             Using line As New Pen(If(active, HighlightColor, Blend(textColor, BackColor, 0.3)), 1.5F)
                 Using dot As New SolidBrush(If(active, HighlightColor, textColor))
-                    For Each anchor In box.Anchors
+                    For Each anchor As PointF In box.Anchors
                         Dim onPad As New PointF(mPadCenter.X + anchor.X * mPadScale, mPadCenter.Y + anchor.Y * mPadScale)
                         Dim onBox As PointF
                         If box.Side < 0 Then

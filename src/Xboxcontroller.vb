@@ -263,4 +263,148 @@ NotSupported:
         End Function
 
     End Module
+    ''' <summary>
+    ''' The first XInput pad that answers, read by Update. While none is connected every input
+    ''' reads released or zero.
+    ''' </summary>
+    Public Class XboxController
+        Private Const LeftThumbDeadZone As Integer = 7849
+        Private Const RightThumbDeadZone As Integer = 8689
+        Private Const TriggerThreshold As Integer = 30
+
+        Private mButtons As Integer
+        Private mConnected As Boolean
+
+        Public ReadOnly Property Connected As Boolean
+            Get
+                Return mConnected
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' No XInput pad, but some other game pad, is plugged in.
+        ''' </summary>
+        Public ReadOnly Property OtherGamepadPresent As Boolean
+            Get
+                Return Not mConnected AndAlso JoystickProbe.AnyPresent()
+            End Get
+        End Property
+
+        Public Property LeftThumbStick As Vector2
+        Public Property RightThumbStick As Vector2
+        Public Property LeftTrigger As Single
+        Public Property RightTrigger As Single
+
+        Public ReadOnly Property DPadUp As Boolean
+            Get
+                Return IsDown(&H1)
+            End Get
+        End Property
+        Public ReadOnly Property DPadDown As Boolean
+            Get
+                Return IsDown(&H2)
+            End Get
+        End Property
+        Public ReadOnly Property DPadLeft As Boolean
+            Get
+                Return IsDown(&H4)
+            End Get
+        End Property
+        Public ReadOnly Property DPadRight As Boolean
+            Get
+                Return IsDown(&H8)
+            End Get
+        End Property
+        Public ReadOnly Property Start As Boolean
+            Get
+                Return IsDown(&H10)
+            End Get
+        End Property
+        Public ReadOnly Property Back As Boolean
+            Get
+                Return IsDown(&H20)
+            End Get
+        End Property
+        Public ReadOnly Property LeftThumbClick As Boolean
+            Get
+                Return IsDown(&H40)
+            End Get
+        End Property
+        Public ReadOnly Property RightThumbClick As Boolean
+            Get
+                Return IsDown(&H80)
+            End Get
+        End Property
+        Public ReadOnly Property LeftShoulder As Boolean
+            Get
+                Return IsDown(&H100)
+            End Get
+        End Property
+        Public ReadOnly Property RightShoulder As Boolean
+            Get
+                Return IsDown(&H200)
+            End Get
+        End Property
+        Public ReadOnly Property A As Boolean
+            Get
+                Return IsDown(&H1000)
+            End Get
+        End Property
+        Public ReadOnly Property B As Boolean
+            Get
+                Return IsDown(&H2000)
+            End Get
+        End Property
+        Public ReadOnly Property X As Boolean
+            Get
+                Return IsDown(&H4000)
+            End Get
+        End Property
+        Public ReadOnly Property Y As Boolean
+            Get
+                Return IsDown(&H8000)
+            End Get
+        End Property
+
+        Private Function IsDown(ByVal mask As Integer) As Boolean
+            Return (mButtons And mask) <> 0
+        End Function
+
+        ''' <summary>
+        ''' Polls user indices 0 to 3 and keeps the first pad that answers.
+        ''' </summary>
+        Public Sub Update()
+            Dim state As New XInputNative.XInputState()
+            mConnected = False
+            For userIndex As UInteger = 0 To 3
+                If XInputNative.GetState(userIndex, state) = XInputNative.Success Then
+                    mConnected = True
+                    Exit For
+                End If
+            Next
+            If Not mConnected Then state = New XInputNative.XInputState()
+            Dim pad = state.Gamepad
+            mButtons = pad.Buttons
+            LeftThumbStick = Stick(pad.ThumbLX, pad.ThumbLY, LeftThumbDeadZone)
+            RightThumbStick = Stick(pad.ThumbRX, pad.ThumbRY, RightThumbDeadZone)
+            LeftTrigger = Trigger(pad.LeftTrigger)
+            RightTrigger = Trigger(pad.RightTrigger)
+        End Sub
+
+        ''' <summary>
+        ''' A stick inside its circular dead zone reads zero. Past it the length is scaled so that
+        ''' the edge of the dead zone gives 0 and full deflection 1, keeping the direction.
+        ''' </summary>
+        Private Shared Function Stick(ByVal rawX As Short, ByVal rawY As Short, ByVal deadZone As Integer) As Vector2
+            Dim length = Math.Sqrt(CDbl(rawX) * rawX + CDbl(rawY) * rawY)
+            If length <= deadZone Then Return New Vector2(0, 0)
+            Dim scaled = Saturate(CSng((length - deadZone) / (32767 - deadZone)))
+            Return New Vector2(CSng(rawX / length * scaled), CSng(rawY / length * scaled))
+        End Function
+
+        Private Shared Function Trigger(ByVal raw As Byte) As Single
+            If raw <= TriggerThreshold Then Return 0
+            Return Saturate(CSng((raw - TriggerThreshold) / (255 - TriggerThreshold)))
+        End Function
+    End Class
 End Namespace
