@@ -93,3 +93,25 @@ Friend Module Pad
     Friend Const LB As Integer = &H100, RB As Integer = &H200, A As Integer = &H1000, B As Integer = &H2000, X As Integer = &H4000, Y As Integer = &H8000
     Friend Const Full As Integer = 32767
 End Module
+
+''' <summary>
+''' While it lives, every modal window that opens on this thread is answered with the given result,
+''' so no test leaves a box waiting.
+''' </summary>
+Friend NotInheritable Class ModalAnswer
+    Implements IDisposable
+    Private ReadOnly mTimer As New System.Windows.Forms.Timer With {.Interval = 100}
+
+    Friend Sub New(ByVal answer As DialogResult)
+        AddHandler mTimer.Tick, Sub()
+                                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                        box.DialogResult = answer
+                                    Next
+                                End Sub
+        mTimer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mTimer.Dispose()
+    End Sub
+End Class
