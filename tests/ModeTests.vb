@@ -1,0 +1,84 @@
+''' <summary>Mode changes with Back, and the quick menu on the pad in setup mode.</summary>
+Public Class ModeTests
+    <Fact>
+    Public Sub BackTapAndHoldChangeTheModes()
+        Using run As New PluginRun()
+            Dim p = run.Plugin
+            run.Click(Pad.Back)
+            Assert.Equal(XBoxEnums.ControlMode.SetupMode, p.ControllerMode)
+            Assert.True(p.MappingShown)
+            run.Click(Pad.Back)
+            Assert.Equal(XBoxEnums.ControlMode.PendantMode, p.ControllerMode)
+            Assert.False(p.MappingShown)
+            run.Loop_(Pad.Back)
+            Assert.True(p.HoldActive)
+            Assert.Equal("Mouse mode", p.HoldFunction)
+            Threading.Thread.Sleep(UCCNCplugin.HoldTimeMs + 100)
+            run.Loop_(0)
+            Assert.Equal(XBoxEnums.ControlMode.MouseMode, p.ControllerMode)
+            Assert.True(p.mouse.Enabled)
+            run.Click(Pad.Back)
+            Assert.Equal(XBoxEnums.ControlMode.MouseMode, p.ControllerMode)
+            run.Click(Pad.Back, hold:=True)
+            Assert.Equal(XBoxEnums.ControlMode.PendantMode, p.ControllerMode)
+            Assert.False(p.mouse.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheMenuButtonsSelectChangeAndClose()
+        Using run As New PluginRun()
+            Dim f = run.Form
+            run.Click(Pad.Back)
+            run.Click(Pad.Right) ' jog step 1 -> 2
+            Assert.True(f.rbJogStep2.Checked)
+            run.Click(Pad.Left)
+            Assert.True(f.rbJogStep1.Checked)
+            run.Click(Pad.Down) ' the speed set
+            run.Click(Pad.A)
+            Assert.True(f.rbLSGrp2.Checked)
+            run.Click(Pad.Up)
+            run.Click(Pad.Up) ' wraps to set 2, right stick Y
+            run.Click(Pad.RB)
+            Assert.Equal(210D, f.nudRSY2.Value)
+            Assert.Equal(210D, f.nudMaxVelRSV.Value)
+            run.Click(Pad.LB)
+            Assert.Equal(200D, f.nudRSY2.Value)
+            For Each close In {Pad.B, Pad.Y, Pad.Back}
+                Assert.Equal(XBoxEnums.ControlMode.SetupMode, run.Plugin.ControllerMode)
+                run.Click(close)
+                Assert.Equal(XBoxEnums.ControlMode.PendantMode, run.Plugin.ControllerMode)
+                Assert.False(run.Plugin.MappingShown)
+                run.Click(Pad.Back)
+            Next
+            Assert.Empty(run.Commands())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HoldingLeftRepeatsWithAGrowingStep()
+        Using run As New PluginRun()
+            run.Click(Pad.Back)
+            run.Click(Pad.Down)
+            run.Click(Pad.Down) ' set 1, left stick X
+            For i As Integer = 1 To 10
+                run.Loop_(Pad.Left)
+            Next
+            run.Loop_(0)
+            ' six loops of 1, then four of 5
+            Assert.Equal(974D, run.Form.nudLSX.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DisplayOnlyLeavesTheOverlayShown()
+        Using run As New PluginRun()
+            run.Click(Pad.Back)
+            run.Click(Pad.X)
+            Assert.Equal(XBoxEnums.ControlMode.PendantMode, run.Plugin.ControllerMode)
+            Assert.True(run.Plugin.MappingShown)
+            Assert.True(run.Plugin.overlay.IsShown)
+            Assert.Empty(run.Commands())
+        End Using
+    End Sub
+End Class
