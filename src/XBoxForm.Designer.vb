@@ -462,7 +462,7 @@ Namespace Plugins
             Me.grpTrigger.Controls.Add(Me.rbVelTrigger)
             Me.grpTrigger.Location = New System.Drawing.Point(12, 196)
             Me.grpTrigger.Name = "grpTrigger"
-            Me.grpTrigger.Size = New System.Drawing.Size(260, 104)
+            Me.grpTrigger.Size = New System.Drawing.Size(270, 104)
             Me.grpTrigger.TabIndex = 11
             Me.grpTrigger.Text = "Stick jogging needs"
             '
@@ -491,7 +491,7 @@ Namespace Plugins
             Me.rbVelTrigger.Location = New System.Drawing.Point(10, 70)
             Me.rbVelTrigger.Name = "rbVelTrigger"
             Me.rbVelTrigger.TabIndex = 2
-            Me.rbVelTrigger.Text = "no trigger; triggers speed the sticks up"
+            Me.rbVelTrigger.Text = "no trigger (triggers add speed)"
             Me.rbVelTrigger.UseVisualStyleBackColor = True
             '
             'cbJSTrigEnab

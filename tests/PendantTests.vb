@@ -141,13 +141,16 @@ Public Class PendantTests
             f.CmbBox_ALongRelease.Text = "200"
             run.Click(Pad.A)
             Assert.Equal({"Callbutton 100"}, run.Commands())
+            f.cbSbHold.Checked = False ' the timer form counts down instead of the status bar
             run.Loop_(Pad.A)
             Assert.True(run.Plugin.HoldActive)
+            Assert.True(run.Plugin.holdTimer.Visible)
             Assert.Equal("200", run.Plugin.HoldFunction)
             Assert.Equal(UCCNCplugin.HoldTimeMs, run.Plugin.HoldTotalMs)
             Threading.Thread.Sleep(UCCNCplugin.HoldTimeMs + 100)
             run.Loop_(0)
             Assert.False(run.Plugin.HoldActive)
+            Assert.False(run.Plugin.holdTimer.Visible)
             Assert.Equal({"Callbutton 200"}, run.Commands())
             f.CmbBox_BRelease.Text = "300"
             run.Click(Pad.B, hold:=True)

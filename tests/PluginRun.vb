@@ -28,6 +28,8 @@ Friend NotInheritable Class PluginRun
         SetPad(0)
         Dim velocities As Double() = {3000, 3000, 1500, 3600, 3600, 3600}
         velocities.CopyTo(Entry.MaxVelocity, 0)
+        ' The version check asks this machine, where nothing answers on port 9.
+        Paths.url = "http://127.0.0.1:9/XBoxProVersion.txt"
         Console.SetOut(mLog)
         Plugin.Init_event(Entry)
         Window.Show()

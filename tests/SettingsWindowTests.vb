@@ -89,7 +89,16 @@ Public Class SettingsWindowTests
 
     <Fact>
     Public Sub CheckForUpdatesReportsOnTheStatusLine()
-        Using run As New PluginRun()
+        Using run As New PluginRun(), server As New Net.HttpListener()
+            server.Prefixes.Add("http://127.0.0.1:18731/")
+            server.Start()
+            server.BeginGetContext(Sub(result)
+                                       Dim context = server.EndGetContext(result)
+                                       Dim body = Text.Encoding.ASCII.GetBytes("99.1")
+                                       context.Response.OutputStream.Write(body, 0, body.Length)
+                                       context.Response.Close()
+                                   End Sub, Nothing)
+            Paths.url = "http://127.0.0.1:18731/XBoxProVersion.txt"
             run.Plugin.Configure_event()
             Using New ModalAnswer(DialogResult.OK)
                 run.Form.btnCheckUpdates.PerformClick()
@@ -99,7 +108,7 @@ Public Class SettingsWindowTests
                     Threading.Thread.Sleep(20)
                 End While
             End Using
-            Assert.StartsWith("Version check: ", run.Form.lblStatus.Text)
+            Assert.Equal("Version check: newer version 99.1 available", run.Form.lblStatus.Text)
         End Using
     End Sub
 End Class
