@@ -7,8 +7,9 @@ bash build.sh
 out=tests/bin/Release/net48
 log=$(mktemp)
 status=0
-(cd "$out" && MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" \
-    mono xunit.console.exe Xboxcontroller.Tests.dll -noshadow -parallel none) 2>&1 | grep -v '^SetWindowPos ' | tee "$log" || status=$?
+# A window manager runs on the virtual screen first: without one Mono's Form.ActiveForm stays Nothing.
+(cd "$out" && MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" sh -c \
+    'matchbox-window-manager 2>/dev/null & sleep 1; mono xunit.console.exe Xboxcontroller.Tests.dll -noshadow -parallel none') 2>&1 | grep -v '^SetWindowPos ' | tee "$log" || status=$?
 summary=$(grep -E 'Total: [0-9]+' "$log" | tail -n 1 || true)
 rm -f "$log"
 [ -n "$summary" ] || { echo "0 passed, 1 failed"; exit 1; }

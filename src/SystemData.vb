@@ -112,7 +112,8 @@ Friend Module SettingsFiles
             ' Ordinal descending order on the names is newest first only because the
             ' yyyyMMdd_HHmmss stamp sorts the same as time. A different stamp format would
             ' break the pruning, the identical-copy check, ListBackups and NewestBackup.
-            Dim existing As List(Of String) = Directory.GetFiles(backupFolder, baseName & "_*.xml").OrderByDescending(Function(f) f, StringComparer.Ordinal).ToList()
+            ' Each ? is one character, so another profile's backups (baseName_profile_stamp) stay out.
+            Dim existing As List(Of String) = Directory.GetFiles(backupFolder, baseName & "_????????_??????.xml").OrderByDescending(Function(f) f, StringComparer.Ordinal).ToList()
             ' Same bytes as the newest backup already - skip binary-
             ' identical settings pile-ups.
             If existing.Count > 0 AndAlso File.ReadAllBytes(existing(0)).SequenceEqual(File.ReadAllBytes(path)) Then Exit Sub
@@ -190,7 +191,7 @@ Friend Module SettingsFiles
         If Not Directory.Exists(backupFolder) Then Return New List(Of String)()
 
         Dim baseName As String = IO.Path.GetFileNameWithoutExtension(path)
-        Return Directory.GetFiles(backupFolder, baseName & "_*.xml").OrderByDescending(Function(f) f, StringComparer.Ordinal).Where(Function(f) IsValidSettingsFile(f)).ToList()
+        Return Directory.GetFiles(backupFolder, baseName & "_????????_??????.xml").OrderByDescending(Function(f) f, StringComparer.Ordinal).Where(Function(f) IsValidSettingsFile(f)).ToList()
     End Function
 
     ' Path of the newest readable dated backup, or Nothing when there
@@ -200,7 +201,7 @@ Friend Module SettingsFiles
         If Not Directory.Exists(backupFolder) Then Return Nothing
 
         Dim baseName As String = IO.Path.GetFileNameWithoutExtension(path)
-        Return Directory.GetFiles(backupFolder, baseName & "_*.xml").OrderByDescending(Function(f) f, StringComparer.Ordinal).FirstOrDefault(Function(f) IsValidSettingsFile(f))
+        Return Directory.GetFiles(backupFolder, baseName & "_????????_??????.xml").OrderByDescending(Function(f) f, StringComparer.Ordinal).FirstOrDefault(Function(f) IsValidSettingsFile(f))
     End Function
 
 End Module

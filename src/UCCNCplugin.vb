@@ -9,6 +9,8 @@ Namespace Plugins
     Public Class UCCNCplugin
         ''' <summary>How long a press must last to count as a hold.</summary>
         Friend Const HoldTimeMs As Integer = 2000
+        ''' <summary>Loops a quick menu button is held before it repeats, about 400 ms.</summary>
+        Friend Const MenuRepeatDelayLoops As Integer = 16
 
         Public UC As Plugininterface.Entry
         Public myform As XBoxForm
@@ -176,7 +178,7 @@ Namespace Plugins
                         chosen = DefaultsFiles.ResolveDefaults(SettingsGuard.DEFAULTS_MM)
                     Case DefaultsFiles.FirstRunChoice.ImportFile
                         Using dlg As New OpenFileDialog With {.Title = "Load settings from an XML file", .Filter = "Settings files (*.xml)|*.xml|All files (*.*)|*.*"}
-                            If dlg.ShowDialog(myform) = DialogResult.OK Then chosen = dlg.FileName
+                            If dlg.ShowDialog(myform) = DialogResult.OK Then chosen = SettingsGuard.ChooseLoadPath(myform, dlg.FileName)
                         End Using
                 End Select
             End If
@@ -250,14 +252,10 @@ Namespace Plugins
         End Sub
 
         ''' <summary>
-        ''' True while a window of this program, the host's included, holds the keyboard focus.
+        ''' True while a window of this program, the host's included, is the active window.
         ''' </summary>
         Private Shared Function ProgramHasFocus() As Boolean
-            If Form.ActiveForm IsNot Nothing Then Return True
-            For Each openForm As Form In Application.OpenForms
-                If openForm.ContainsFocus Then Return True
-            Next
-            Return False
+            Return Form.ActiveForm IsNot Nothing
         End Function
 
         Private Sub RunPendant()
@@ -309,6 +307,11 @@ Namespace Plugins
         End Sub
 
         Private Sub RunSetup()
+            ' A double-click on the overlay hides it, and the menu with it.
+            If Not MappingShown Then
+                LeaveSetupMode(False)
+                Return
+            End If
             MenuPress(mUp, MenuInput.Up)
             MenuPress(mDown, MenuInput.Down)
             MenuRepeat(mLeft, MenuInput.Left)
@@ -326,9 +329,15 @@ Namespace Plugins
             If button.Edge = Edge.Pressed Then overlay.HandleMenuInput(input, 0)
         End Sub
 
-        ''' <summary>Once on the press, then every loop while held, with the loops held so far.</summary>
+        ''' <summary>
+        ''' Once on the press; held past the repeat delay, every loop, with the loops repeated so far.
+        ''' </summary>
         Private Sub MenuRepeat(ByVal button As PadButton, ByVal input As MenuInput)
-            If button.IsDown Then overlay.HandleMenuInput(input, button.LoopsHeld)
+            If button.Edge = Edge.Pressed Then
+                overlay.HandleMenuInput(input, 0)
+            ElseIf button.IsDown AndAlso button.LoopsHeld >= MenuRepeatDelayLoops Then
+                overlay.HandleMenuInput(input, button.LoopsHeld - MenuRepeatDelayLoops)
+            End If
         End Sub
 
 #End Region

@@ -1738,14 +1738,14 @@ Namespace Plugins
             '
             Me.btnSaveDefaults.Location = New System.Drawing.Point(300, 486)
             Me.btnSaveDefaults.Name = "btnSaveDefaults"
-            Me.btnSaveDefaults.Size = New System.Drawing.Size(140, 28)
+            Me.btnSaveDefaults.Size = New System.Drawing.Size(240, 28)
             Me.btnSaveDefaults.TabIndex = 3
-            Me.btnSaveDefaults.Text = "Save as defaults..."
+            Me.btnSaveDefaults.Text = "Save current settings as defaults"
             Me.btnSaveDefaults.UseVisualStyleBackColor = True
             '
             'btnCheckUpdates
             '
-            Me.btnCheckUpdates.Location = New System.Drawing.Point(446, 486)
+            Me.btnCheckUpdates.Location = New System.Drawing.Point(546, 486)
             Me.btnCheckUpdates.Name = "btnCheckUpdates"
             Me.btnCheckUpdates.Size = New System.Drawing.Size(140, 28)
             Me.btnCheckUpdates.TabIndex = 4

@@ -65,7 +65,7 @@ Namespace Plugins
                 combo.Items.AddRange(items)
                 combo.Text = text
             Next
-            lblCatalog.Text = ButtonCatalog.Entries.Count & " UCCNC buttons from " &
+            lblCatalog.Text = ButtonCatalog.Entries.Count - ButtonCatalog.MacroCount & " UCCNC buttons from " &
                 If(ButtonCatalog.FromUccncDocumentation, "the UCCNC documentation", "the built-in list") &
                 ", " & ButtonCatalog.MacroCount & " macros of this profile. Type a button number or a name, or pick one."
         End Sub

@@ -56,17 +56,36 @@ Public Class ModeTests
     End Sub
 
     <Fact>
-    Public Sub HoldingLeftRepeatsWithAGrowingStep()
+    Public Sub ATapMovesOneNotchAndHoldingRepeatsWithAGrowingStep()
         Using run As New PluginRun()
             run.Click(Pad.Back)
+            For i As Integer = 1 To 4 ' a tap of 0.1 s
+                run.Loop_(Pad.Right)
+            Next
+            run.Loop_(0)
+            Assert.True(run.Form.rbJogStep2.Checked)
             run.Click(Pad.Down)
             run.Click(Pad.Down) ' set 1, left stick X
-            For i As Integer = 1 To 10
+            For i As Integer = 1 To UCCNCplugin.MenuRepeatDelayLoops + 10
                 run.Loop_(Pad.Left)
             Next
             run.Loop_(0)
-            ' six loops of 1, then four of 5
-            Assert.Equal(974D, run.Form.nudLSX.Value)
+            ' the press, then past the delay six loops of 1 and four of 5
+            Assert.Equal(973D, run.Form.nudLSX.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HidingTheOverlayGivesPendantModeBack()
+        Using run As New PluginRun()
+            run.Click(Pad.Back)
+            Dim box = run.Plugin.overlay.Bounds
+            Diagnostics.Process.Start("xdotool", $"mousemove {box.X + 20} {box.Y + 20} click --repeat 2 --delay 80 1").WaitForExit()
+            PluginRun.WaitFor(Function() Not run.Plugin.overlay.IsShown)
+            run.Loop_(0)
+            Assert.Equal(XBoxEnums.ControlMode.PendantMode, run.Plugin.ControllerMode)
+            run.Click(Pad.Up)
+            Assert.Equal({"Code G91 G0 Y0.01", "Code G90"}, run.Commands())
         End Using
     End Sub
 

@@ -175,18 +175,27 @@ Public Class PendantTests
     End Sub
 
     <Fact>
-    Public Sub NothingActsWhileNoWindowOfTheProgramHasTheFocus()
-        ' Not started, so no status bar is there to take the focus when the host window goes; under
-        ' Mono a hidden window keeps it.
-        Using run As New PluginRun(startup:=False)
+    Public Sub NothingActsWhileAnotherProgramIsActive()
+        Using run As New PluginRun()
             run.Form.CmbBox_APress.Text = "128"
             run.Loop_(0, lt:=255, ly:=Pad.Full)
             Assert.Equal({"JogOnSpeed Y + 1000"}, run.Commands())
-            run.Window.Dispose()
-            Application.DoEvents()
-            run.Loop_(Pad.A, lt:=255, ly:=Pad.Full)
-            Assert.True(run.Plugin.ActionsBlocked)
-            Assert.Equal({"StopJog Y"}, run.Commands())
+            ' Another X client's window is clicked, as a user would.
+            Using other = Diagnostics.Process.Start("xmessage", "-name OtherProgram another program")
+                Diagnostics.Process.Start("xdotool", "search --sync --classname OtherProgram mousemove --window %1 200 200 click 1").WaitForExit()
+                PluginRun.WaitFor(Function() Form.ActiveForm Is Nothing)
+                run.Loop_(Pad.A, lt:=255, ly:=Pad.Full)
+                Assert.True(run.Plugin.ActionsBlocked)
+                Assert.Equal({"StopJog Y"}, run.Commands())
+                run.Loop_(0, lt:=255, ly:=Pad.Full)
+                Assert.Empty(run.Commands())
+                other.Kill()
+            End Using
+            ' The window manager gives the focus back to the host's window.
+            PluginRun.WaitFor(Function() Form.ActiveForm IsNot Nothing)
+            run.Click(Pad.A)
+            Assert.False(run.Plugin.ActionsBlocked)
+            Assert.Equal({"Callbutton 128"}, run.Commands())
         End Using
     End Sub
 End Class

@@ -80,6 +80,15 @@ Friend NotInheritable Class PluginRun
         Return lines
     End Function
 
+    ''' <summary>Pumps the window messages until the condition holds, 10 s at most.</summary>
+    Friend Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until = DateTime.Now.AddSeconds(10)
+        While Not condition() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Plugin.Shutdown_event()
         Window.Dispose()

@@ -88,6 +88,36 @@ Public Class SettingsWindowTests
     End Sub
 
     <Fact>
+    Public Sub TheCatalogLineCountsTheMacrosApartFromTheButtons()
+        Dim macros = Path.Combine(Application.StartupPath, "Profiles", "Macro_mill")
+        Directory.CreateDirectory(macros)
+        File.WriteAllText(Path.Combine(macros, "M20001.txt"), "// Probe Z")
+        Try
+            Using run As New PluginRun(startup:=False)
+                run.Entry.ProfileName = "mill"
+                run.Plugin.Startup_event()
+                Assert.StartsWith("1 UCCNC buttons from the built-in list, 1 macros", run.Form.lblCatalog.Text)
+            End Using
+        Finally
+            Directory.Delete(Path.Combine(Application.StartupPath, "Profiles"), True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RestoreOffersOnlyTheFilesOwnBackupsNotAnotherProfiles()
+        Using run As New PluginRun()
+            Dim mill = Paths.pathXMLSettings & "Backups\xboxcontroller_mill_20991231_235959.xml"
+            File.WriteAllText(mill, "<ChildForm><Control Type=""System.Windows.Forms.TextBox"" Name=""jog1""><Text>0.5</Text></Control></ChildForm>")
+            run.Plugin.Configure_event()
+            Using New ModalAnswer(DialogResult.OK)
+                run.Form.btnRestore.PerformClick()
+            End Using
+            Assert.Equal("0.01", run.Form.jog1.Text)
+            Assert.True(File.Exists(mill))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CheckForUpdatesReportsOnTheStatusLine()
         Using run As New PluginRun(), server As New Net.HttpListener()
             server.Prefixes.Add("http://127.0.0.1:18731/")

@@ -19,6 +19,48 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub AFirstRunImportOfADamagedFileKeepsTheBuiltInValuesWithANotice()
+        Dim damaged = Path.Combine(Path.GetTempPath(), "damaged-settings.xml")
+        File.WriteAllText(damaged, "<ChildForm><Control Type=""System.Windows.Forms.TextBox"" Name=""jog1""><Text>0.5</Text>")
+        Dim captions As New List(Of String)
+        Using driver As New Timer With {.Interval = 100}
+            ' The welcome dialog: import a file; the file dialog: the damaged file; any other box: OK.
+            AddHandler driver.Tick, Sub()
+                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                            captions.Add(box.Text)
+                                            Dim all = Descendants(box)
+                                            Dim import = all.OfType(Of RadioButton)().FirstOrDefault(Function(r) r.Text.StartsWith("Load settings"))
+                                            Dim fileName = all.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                            If import IsNot Nothing Then
+                                                import.Checked = True
+                                                box.DialogResult = DialogResult.OK
+                                            ElseIf fileName IsNot Nothing Then
+                                                fileName.Text = damaged
+                                                all.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                            Else
+                                                box.DialogResult = DialogResult.OK
+                                            End If
+                                        Next
+                                    End Sub
+            driver.Start()
+            Using run As New PluginRun(settingsXml:=Nothing)
+                Assert.Equal("0.01", run.Form.jog1.Text)
+                Assert.NotNull(run.Plugin.statusBar)
+            End Using
+        End Using
+        Assert.Contains("XBox Controller Pro: settings not loaded", captions)
+    End Sub
+
+    Private Shared Function Descendants(ByVal parent As Control) As List(Of Control)
+        Dim result As New List(Of Control)
+        For Each child As Control In parent.Controls
+            result.Add(child)
+            result.AddRange(Descendants(child))
+        Next
+        Return result
+    End Function
+
+    <Fact>
     Public Sub LoopMapsThePadIntoThePadFieldsAndAMissingFileIsNoPad()
         Using run As New PluginRun()
             Dim p = run.Plugin
