@@ -182,7 +182,7 @@ Public Class PendantTests
             Assert.Equal({"JogOnSpeed Y + 1000"}, run.Commands())
             ' Another X client's window is clicked, as a user would.
             Using other = Diagnostics.Process.Start("xmessage", "-name OtherProgram another program")
-                Diagnostics.Process.Start("xdotool", "search --sync --classname OtherProgram mousemove --window %1 200 200 click 1").WaitForExit()
+                Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --classname OtherProgram mousemove --window %1 200 200 click 1").WaitForExit()
                 PluginRun.WaitFor(Function() Form.ActiveForm Is Nothing)
                 run.Loop_(Pad.A, lt:=255, ly:=Pad.Full)
                 Assert.True(run.Plugin.ActionsBlocked)
