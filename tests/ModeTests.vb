@@ -79,7 +79,7 @@ Public Class ModeTests
     Public Sub HidingTheOverlayGivesPendantModeBack()
         Using run As New PluginRun()
             run.Click(Pad.Back)
-            Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --name ""^Button mapping$"" mousemove --window %1 20 20 click --repeat 2 --delay 80 1").WaitForExit()
+            Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --name ""^Button mapping$"" mousemove --window %1 20 20 click --repeat 2 --delay 80 1").WaitForExit(10000)
             PluginRun.WaitFor(Function() Not run.Plugin.overlay.IsShown)
             run.Loop_(0)
             Assert.Equal(XBoxEnums.ControlMode.PendantMode, run.Plugin.ControllerMode)

@@ -182,17 +182,18 @@ Public Class PendantTests
             Assert.Equal({"JogOnSpeed Y + 1000"}, run.Commands())
             ' Another X client's window is clicked, as a user would.
             Using other = Diagnostics.Process.Start("xmessage", "-name OtherProgram another program")
-                Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --classname OtherProgram mousemove --window %1 200 200 click 1").WaitForExit()
+                Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --classname OtherProgram mousemove --window %1 200 200 click 1").WaitForExit(10000)
                 PluginRun.WaitFor(Function() Form.ActiveForm Is Nothing)
-                run.Loop_(Pad.A, lt:=255, ly:=Pad.Full)
+                PluginRun.SetPad(Pad.A, lt:=255, ly:=Pad.Full)
+                run.Plugin.Loop_event()
                 Assert.True(run.Plugin.ActionsBlocked)
                 Assert.Equal({"StopJog Y"}, run.Commands())
-                run.Loop_(0, lt:=255, ly:=Pad.Full)
+                PluginRun.SetPad(0, lt:=255, ly:=Pad.Full)
+                run.Plugin.Loop_event()
                 Assert.Empty(run.Commands())
                 other.Kill()
             End Using
-            ' The window manager gives the focus back to the host's window.
-            PluginRun.WaitFor(Function() Form.ActiveForm IsNot Nothing)
+            ' The window manager gives the focus back to the host's window, and Click waits for it.
             run.Click(Pad.A)
             Assert.False(run.Plugin.ActionsBlocked)
             Assert.Equal({"Callbutton 128"}, run.Commands())

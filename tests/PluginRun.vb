@@ -58,11 +58,15 @@ Friend NotInheritable Class PluginRun
         File.WriteAllText(Path.Combine(Path.GetTempPath(), PadFile), String.Join(" ", buttons, lt, rt, lx, ly, rx, ry))
     End Sub
 
-    ''' <summary>Sets the pad and runs one host loop.</summary>
+    ''' <summary>
+    ''' Sets the pad and runs one host loop once a window of the program is active: the window manager
+    ''' activates a window a moment after it is shown, or after the active one is hidden.
+    ''' </summary>
     Friend Sub Loop_(ByVal buttons As Integer, Optional ByVal lt As Integer = 0, Optional ByVal rt As Integer = 0,
                      Optional ByVal lx As Integer = 0, Optional ByVal ly As Integer = 0,
                      Optional ByVal rx As Integer = 0, Optional ByVal ry As Integer = 0)
         SetPad(buttons, lt, rt, lx, ly, rx, ry)
+        WaitFor(Function() System.Windows.Forms.Form.ActiveForm IsNot Nothing)
         Plugin.Loop_event()
     End Sub
 
