@@ -356,9 +356,10 @@ Public Class MappingOverlayForm
                     split = at
                     at = line.IndexOf(" "c, at + 1)
                 End While
-                ' With no usable space the line is left as it is; drawing clips it at
-                ' MaxActionWidth with an ellipsis.
-                If split <= 0 Then Exit Do
+                ' With no usable space past the line's leading spaces (a continuation line's
+                ' indent), the line is left as it is; drawing clips it at MaxActionWidth with an
+                ' ellipsis.
+                If split <= line.Length - line.TrimStart(" "c).Length Then Exit Do
                 lines.Add(line.Substring(0, split))
                 line = "   " & line.Substring(split + 1)
             Loop

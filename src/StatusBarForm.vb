@@ -178,9 +178,9 @@ Public Class StatusBarForm
         ' REFRESH ALARM TEXT EVERY 500MS - DOWNSAMPLING THE GETMESSAGES API CALL
         '------------------------
         If mMain.cbSbAlarm.Checked Then
-            ' The second test forces a reread when TickCount is below the stored value, as after
-            ' TickCount wraps.
-            If Environment.TickCount - mAlarmAt >= 500 OrElse Environment.TickCount < mAlarmAt Then
+            ' The difference is taken as Long, so it cannot overflow. The second test forces a
+            ' reread when TickCount is below the stored value, as after TickCount wraps.
+            If CLng(Environment.TickCount) - mAlarmAt >= 500 OrElse Environment.TickCount < mAlarmAt Then
                 mAlarmText = MappingBuilder.AlarmText(mPlugin)
                 mAlarmAt = Environment.TickCount
             End If
@@ -530,7 +530,8 @@ Public Class StatusBarForm
         If Not mPlugin.HoldActive Then Return -1
         ' Max(1) keeps the division valid when the total is 0 or negative.
         Dim total = Math.Max(1, mPlugin.HoldTotalMs)
-        Dim elapsed = Math.Max(0, Environment.TickCount - mPlugin.HoldStartTick)
+        ' Taken as Long and kept to 32 bits, the difference stays right when TickCount wraps.
+        Dim elapsed = Math.Max(0L, (CLng(Environment.TickCount) - mPlugin.HoldStartTick) And &HFFFFFFFFL)
         remainingMs = Math.Max(0, total - elapsed)
         ' With a total of 2000 and 500 elapsed, this gives 0.25 and 1500 remaining, shown as "HOLD
         ' 1.5".
@@ -580,6 +581,7 @@ Public Class StatusBarForm
 
     Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
         mTick.Stop()
+        mHoldTick.Stop()
         MyBase.OnFormClosing(e)
     End Sub
 End Class

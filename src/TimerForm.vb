@@ -48,7 +48,7 @@ Public Class TimerForm
         ' ShowTimer resets closetime before the timer is started, so this value is replaced on
         ' every showing.
         closetime = holdTime * 10000
-        Me.Opacity = opacity
+        Me.Opacity = opacity / 100
         Dim temp As IntPtr = Me.Handle     'FORCES windows to create a handle for the form even if hidden !!!!!!
 
     End Sub
@@ -149,10 +149,10 @@ Public Class TimerForm
         Me.BackColor = MainForm.btnResultBackColor.BackColor
         Me.Opacity = MainForm.nudOverlayOpacity.Value / 100
 
-        ' The last assignment wins: the percent argument overrides the overlay setting above, so
-        ' 40 gives 0.4.
-        Me.Opacity = opacity / 100
         Me.Show()
+        ' The last assignment wins: the percent argument overrides the overlay setting above and
+        ' the one that the first Show's Load sets, so 40 gives 0.4.
+        Me.Opacity = opacity / 100
         Me.TopMost = True
 
         ' Get the Width of the primary screen of the user.

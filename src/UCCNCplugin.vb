@@ -79,7 +79,8 @@ Namespace Plugins
 
             Friend ReadOnly Property HeldLong As Boolean
                 Get
-                    Return Environment.TickCount - DownSince >= HoldTimeMs
+                    ' Taken as Long and kept to 32 bits, the difference stays right when TickCount wraps.
+                    Return ((CLng(Environment.TickCount) - DownSince) And &HFFFFFFFFL) >= HoldTimeMs
                 End Get
             End Property
         End Class

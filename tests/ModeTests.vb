@@ -17,6 +17,18 @@ Public Class ModeTests
             run.Loop_(0)
             Assert.Equal(XBoxEnums.ControlMode.MouseMode, p.ControllerMode)
             Assert.True(p.mouse.Enabled)
+            ' In menu mode A sends Enter to the active window instead of a left click.
+            Dim enterSeen = False
+            For Each open In Application.OpenForms.Cast(Of Form)().ToList()
+                open.KeyPreview = True
+                AddHandler open.KeyDown, Sub(sender, e) enterSeen = enterSeen OrElse e.KeyCode = Keys.Enter
+            Next
+            p.mouse.MenuMode = True
+            run.Loop_(Pad.A)
+            PluginRun.WaitFor(Function() enterSeen)
+            run.Loop_(0)
+            p.mouse.MenuMode = False
+            Assert.True(enterSeen)
             run.Click(Pad.Back)
             Assert.Equal(XBoxEnums.ControlMode.MouseMode, p.ControllerMode)
             run.Click(Pad.Back, hold:=True)
@@ -91,8 +103,13 @@ Public Class ModeTests
     <Fact>
     Public Sub DisplayOnlyLeavesTheOverlayShown()
         Using run As New PluginRun()
-            run.Click(Pad.Back)
-            run.Click(Pad.X)
+            ' An action word wider than the action column is left whole on its continuation line.
+            run.Form.CmbBox_APress.Text = "Go " & New String("W"c, 80)
+            ' A wrap that never ends would freeze this thread; the watchdog ends the run instead.
+            Using New Threading.Timer(Sub(state) Environment.FailFast("The overlay's word wrap never ended."), Nothing, 30000, Threading.Timeout.Infinite)
+                run.Click(Pad.Back)
+                run.Click(Pad.X)
+            End Using
             Assert.Equal(XBoxEnums.ControlMode.PendantMode, run.Plugin.ControllerMode)
             Assert.True(run.Plugin.MappingShown)
             Assert.True(run.Plugin.overlay.IsShown)

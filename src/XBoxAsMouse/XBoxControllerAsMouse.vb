@@ -109,9 +109,9 @@ Namespace XBoxAsMouse
         End Sub
 
         Private Sub Update()
-            ' Nothing runs while disabled, while the plugin blocks actions, or in menu mode.
-            ' During that time the edge flags are not updated.
-            If _Enabled AndAlso Pluginmain.ActionsBlocked = False AndAlso _MenuMode = False Then
+            ' Nothing runs while disabled or while the plugin blocks actions. During that time the
+            ' edge flags are not updated. Menu mode skips only the pointer and its buttons.
+            If _Enabled AndAlso Pluginmain.ActionsBlocked = False Then
                 ' An exception from any step is dropped so the timer keeps ticking. The steps
                 ' after the failing one are skipped for that tick.
                 Try
