@@ -28,7 +28,7 @@ Public Class MappingOverlayForm
 
     Private ReadOnly mPlugin As Plugins.UCCNCplugin
     Private ReadOnly mMain As Plugins.XBoxForm
-    Private WithEvents mRefresh As New Timer With {.Interval = MaxActionWidth}
+    Private WithEvents mRefresh As New Timer With {.Interval = 300}
     Private WithEvents mAutoHide As New Timer
     Private mSections As New List(Of MappingSection)
     Private mAlarm As String = ""
@@ -309,7 +309,7 @@ Public Class MappingOverlayForm
             End If
             ' Everything that changes the layout goes into the signature; when it matches, the
             ' tick does no relayout and no repaint.
-            Dim signature As String = If(diagram, "D", "L") & MappingBuilder.Signature(mPlugin, sections) & "|" & CStr(mMain.nudMappingFontSize.Value) & "|" & status & "|" & mAlarmNow &
+            Dim signature As String = If(diagram, "D", "L") & MappingBuilder.Signature(mPlugin, sections) & "|" & mMain.nudMappingFontSize.Value & "|" & status & "|" & mAlarmNow &
                 If(mMenuActive, "|M" & mMenu.Signature(), "")
             If signature = mSignature Then Return
             mSignature = signature
@@ -420,12 +420,12 @@ Public Class MappingOverlayForm
                 Next
             Next
         Next
-        Dim key0 As Integer = mKeyWidth(0) + KeyGap + actionWidth(0)
+        Dim column0Width As Integer = mKeyWidth(0) + KeyGap + actionWidth(0)
         ' Zero when everything fit in one column, so no second column width is added.
-        Dim key1 As Integer = If(column = 1, mKeyWidth(1) + KeyGap + actionWidth(1), 0)
+        Dim column1Width As Integer = If(column = 1, mKeyWidth(1) + KeyGap + actionWidth(1), 0)
         mColumnLeft(0) = Pad
-        mColumnLeft(1) = Pad + key0 + ColumnGap
-        Dim formWidth As Integer = Pad + key0 + If(column = 1, ColumnGap + key1, 0) + Pad
+        mColumnLeft(1) = Pad + column0Width + ColumnGap
+        Dim formWidth As Integer = Pad + column0Width + If(column = 1, ColumnGap + column1Width, 0) + Pad
         ' The form is also wide enough for the title with room left for the alarm.
         formWidth = Math.Max(formWidth, Measure(MappingBuilder.ModeTitle(mPlugin) & "  ·  button map", mTitleFont).Width + AlarmReserve() + Pad * 2)
         Dim formHeight As Integer = Pad + mTitleHeight + Math.Max(columnHeight(0), columnHeight(1)) + Pad
@@ -457,9 +457,8 @@ Public Class MappingOverlayForm
             Next
             Dim titleWidth As Integer = Measure(box.Section.Title.ToUpperInvariant(), mSectionFont).Width
             mBoxKeyWidth.Add(keyWidth)
-            ' 16 is BoxPad on both sides and 12 is KeyGap. The height drops the trailing 4 of the
-            ' last row.
-            sizes.Add(New Size(16 + Math.Max(titleWidth, keyWidth + 12 + actionWidth), 16 + bodyHeight - 4))
+            ' The height drops the trailing 4 of the last row.
+            sizes.Add(New Size(BoxPad * 2 + Math.Max(titleWidth, keyWidth + KeyGap + actionWidth), BoxPad * 2 + bodyHeight - 4))
         Next
         Dim leftWidth As Integer = 0
         Dim rightWidth As Integer = 0
@@ -523,7 +522,7 @@ Public Class MappingOverlayForm
         ClientSize = New Size(formWidth, CInt(maxY - minY) + Pad * 2 + mTitleHeight + StatusHeight())
     End Sub
 
-    Private Sub PaintDiagram(ByVal g As Graphics, ByVal textColor As Color, ByVal dim_ As Color, ByVal flags As TextFormatFlags)
+    Private Sub PaintDiagram(ByVal g As Graphics, ByVal textColor As Color, ByVal dimColor As Color, ByVal flags As TextFormatFlags)
         g.SmoothingMode = SmoothingMode.AntiAlias
         DrawPad(g)
         For i As Integer = 0 To mBoxes.Count - 1
@@ -559,7 +558,7 @@ Public Class MappingOverlayForm
             End Using
             Dim x As Integer = r.Left + BoxPad
             Dim y As Integer = r.Top + BoxPad
-            TextRenderer.DrawText(g, box.Section.Title.ToUpperInvariant(), mSectionFont, New Point(x, y), dim_, flags)
+            TextRenderer.DrawText(g, box.Section.Title.ToUpperInvariant(), mSectionFont, New Point(x, y), dimColor, flags)
             y += mLineHeight + 6
             Dim actionLeft As Integer = x + mBoxKeyWidth(i) + KeyGap
             For Each row In box.Section.Rows
@@ -607,16 +606,16 @@ Public Class MappingOverlayForm
         Dim body As Color = Blend(ForeColor, BackColor, 0.8)
         Dim edge As Color = Blend(ForeColor, BackColor, 0.45)
         Dim s = mSnap
-        Using dark As New GraphicsPath(), outline As New GraphicsPath(), inner As New GraphicsPath()
+        Using bar As New GraphicsPath(), leftGrip As New GraphicsPath(), rightGrip As New GraphicsPath()
             ' The body is a rounded bar joined with two grip ellipses into one region, so overlaps
             ' fill once.
-            AddRoundedRect(dark, -128, -62, 256, 104, 48)
-            outline.AddEllipse(-134, -2, 84, 120)
-            inner.AddEllipse(50, -2, 84, 120)
-            Using padRegion As New Region(dark)
+            AddRoundedRect(bar, -128, -62, 256, 104, 48)
+            leftGrip.AddEllipse(-134, -2, 84, 120)
+            rightGrip.AddEllipse(50, -2, 84, 120)
+            Using padRegion As New Region(bar)
                 Using brush As New SolidBrush(body)
-                    padRegion.Union(outline)
-                    padRegion.Union(inner)
+                    padRegion.Union(leftGrip)
+                    padRegion.Union(rightGrip)
                     g.FillRegion(brush, padRegion)
                 End Using
             End Using
@@ -651,7 +650,7 @@ Public Class MappingOverlayForm
             ' Y is negated because screen y grows downward; the left stick moves up to 9 units and
             ' the right up to 8.
             g.FillEllipse(If(s.LClick, clickBrush, dot), -96 + s.LX * 9, -39 - s.LY * 9, 28, 28)
-            g.DrawEllipse(thick, 24, 0, LeaderGap, LeaderGap)
+            g.DrawEllipse(thick, 24, 0, 44, 44)
             g.FillEllipse(If(s.RClick, clickBrush, dot), 34 + s.RX * 8, 10 - s.RY * 8, 24, 24)
         End Using
         ' Face buttons, pressed ones solid with a focus ring.
@@ -769,33 +768,33 @@ Public Class MappingOverlayForm
         If mActionFont Is Nothing Then Return
         Dim g = e.Graphics
         Dim textColor = ForeColor
-        Dim dim_ = Blend(textColor, BackColor, 0.35)
-        Dim rule = Blend(textColor, BackColor, 0.15)
+        Dim dimColor = Blend(textColor, BackColor, 0.35)
+        Dim titleColor = Blend(textColor, BackColor, 0.15)
         ' SingleLine with EndEllipsis is why actions are split on line feeds and drawn one line at
         ' a time.
         Dim flags = TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix Or
             TextFormatFlags.SingleLine Or TextFormatFlags.NoPadding
-        Using frame As New Pen(dim_)
+        Using frame As New Pen(dimColor)
             g.DrawRectangle(frame, 0, 0, ClientSize.Width - 1, ClientSize.Height - 1)
             g.DrawLine(frame, Pad, Pad + mTitleHeight - 4, ClientSize.Width - Pad, Pad + mTitleHeight - 4)
         End Using
-        TextRenderer.DrawText(g, MappingBuilder.ModeTitle(mPlugin) & "  ·  button map", mTitleFont, New Point(Pad, Pad), rule, flags)
+        TextRenderer.DrawText(g, MappingBuilder.ModeTitle(mPlugin) & "  ·  button map", mTitleFont, New Point(Pad, Pad), titleColor, flags)
         If mAlarm.Length > 0 Then
             Dim alarmWidth As Integer = Measure(mAlarm, mTitleFont).Width
             TextRenderer.DrawText(g, mAlarm, mTitleFont, New Point(ClientSize.Width - Pad - alarmWidth, Pad), AlarmColor, flags)
         End If
-        PaintStatus(g, dim_, flags)
-        PaintMenu(g, textColor, dim_, flags)
+        PaintStatus(g, dimColor, flags)
+        PaintMenu(g, textColor, dimColor, flags)
         ' The menu and status are painted first; the diagram path returns before the list drawing.
         If mDiagram Then
-            PaintDiagram(g, textColor, dim_, flags)
+            PaintDiagram(g, textColor, dimColor, flags)
             Return
         End If
         Dim listTop As Integer = Pad + mTitleHeight
         For Each entry In mPlaced
             Dim colLeft As Integer = mColumnLeft(entry.Column)
             Dim y As Integer = listTop + entry.Top
-            TextRenderer.DrawText(g, entry.Section.Title.ToUpperInvariant(), mSectionFont, New Point(colLeft, y), dim_, flags)
+            TextRenderer.DrawText(g, entry.Section.Title.ToUpperInvariant(), mSectionFont, New Point(colLeft, y), dimColor, flags)
             y += mLineHeight + 6
             Dim actionLeft As Integer = colLeft + mKeyWidth(entry.Column) + KeyGap
             For Each row In entry.Section.Rows
@@ -894,7 +893,7 @@ Public Class MappingOverlayForm
         ClientSize = New Size(panelLeft + panelWidth + Pad, Math.Max(ClientSize.Height, panelTop + panelHeight + Pad + StatusHeight()))
     End Sub
 
-    Private Sub PaintMenu(ByVal g As Graphics, ByVal textColor As Color, ByVal dim_ As Color, ByVal flags As TextFormatFlags)
+    Private Sub PaintMenu(ByVal g As Graphics, ByVal textColor As Color, ByVal dimColor As Color, ByVal flags As TextFormatFlags)
         If Not mMenuActive OrElse mMenu Is Nothing OrElse mPanelRect.IsEmpty Then Return
         Using back As New SolidBrush(Blend(BackColor, textColor, 0.1))
             Using edge As New Pen(Blend(textColor, BackColor, 0.5))
@@ -904,14 +903,14 @@ Public Class MappingOverlayForm
         End Using
         Dim x = mPanelRect.Left + 8
         Dim y = mPanelRect.Top + 8
-        TextRenderer.DrawText(g, "QUICK SETTINGS", mSectionFont, New Point(x, y), dim_, flags)
+        TextRenderer.DrawText(g, "QUICK SETTINGS", mSectionFont, New Point(x, y), dimColor, flags)
         y += mLineHeight + 6
         Dim keyWidth As Integer = 0
         For Each item In mMenu.Items
             keyWidth = Math.Max(keyWidth, Measure(item.Label, mKeyFont).Width)
         Next
-        ' 24 is KeyGap twice, the same gap ApplyMenuExtent measured.
-        Dim valueX As Integer = x + keyWidth + 24
+        ' The same gap ApplyMenuExtent measured.
+        Dim valueX As Integer = x + keyWidth + KeyGap * 2
         For i As Integer = 0 To mMenu.Items.Count - 1
             Dim item = mMenu.Items(i)
             Dim row As New Rectangle(mPanelRect.Left + 3, y - 2, mPanelRect.Width - 6, mLineHeight + 6)
@@ -925,8 +924,8 @@ Public Class MappingOverlayForm
             y += mLineHeight + 8
         Next
         y += 8
-        TextRenderer.DrawText(g, "↑↓ select    ←→ change    LB/RB big steps", mActionFont, New Point(x, y), dim_, flags)
-        TextRenderer.DrawText(g, "A speed set    X display only    B or Back: close", mActionFont, New Point(x, y + mLineHeight), dim_, flags)
+        TextRenderer.DrawText(g, "↑↓ select    ←→ change    LB/RB big steps", mActionFont, New Point(x, y), dimColor, flags)
+        TextRenderer.DrawText(g, "A speed set    X display only    B or Back: close", mActionFont, New Point(x, y + mLineHeight), dimColor, flags)
     End Sub
 
     ''' <summary>
@@ -941,16 +940,16 @@ Public Class MappingOverlayForm
         Return mLineHeight + 14
     End Function
 
-    Private Sub PaintStatus(ByVal g As Graphics, ByVal dim_ As Color, ByVal flags As TextFormatFlags)
+    Private Sub PaintStatus(ByVal g As Graphics, ByVal dimColor As Color, ByVal flags As TextFormatFlags)
         If mStatus.Length = 0 Then Return
         ' The status line turns to the highlight color while the plugin reports actions blocked.
         Dim blocked As Boolean = mPlugin.ActionsBlocked
         Dim statusTop As Integer = ClientSize.Height - StatusHeight()
-        Using rule As New Pen(dim_)
+        Using rule As New Pen(dimColor)
             g.DrawLine(rule, Pad, statusTop + 2, ClientSize.Width - Pad, statusTop + 2)
         End Using
         TextRenderer.DrawText(g, mStatus, mActionFont, New Point(Pad, statusTop + 8),
-            If(blocked, HighlightColor, dim_), flags)
+            If(blocked, HighlightColor, dimColor), flags)
     End Sub
 
     Private Shared Function Blend(ByVal a As Color, ByVal b As Color, ByVal amountOfB As Double) As Color
