@@ -75,8 +75,8 @@ Friend NotInheritable Class MappingBuilder
         Dim parts As New List(Of String)
         If plugin.ActionsBlocked Then parts.Add("PAD ACTIONS BLOCKED")
         If plugin.ControllerMode = XBoxEnums.ControlMode.PendantMode Then
-            Dim step_ As String = CurrentStepSize(f)
-            If step_.Length > 0 Then parts.Add("Step " + step_)
+            Dim stepSize As String = CurrentStepSize(f)
+            If stepSize.Length > 0 Then parts.Add("Step " + stepSize)
             If f.currentLSpdGrp = XBoxEnums.StickSpeedGroup.one Then parts.Add("Speed set 1")
             If f.currentLSpdGrp = XBoxEnums.StickSpeedGroup.two Then parts.Add("Speed set 2")
             ' The master switch overrides both per-stick boxes, so with it cleared the line
@@ -257,13 +257,12 @@ Friend NotInheritable Class MappingBuilder
         ' An unassigned shortcut shows no direction and no step size.
         If Not a.IsAxis Then Return "not assigned"
         ' Only the first character of the axis name is used as the axis letter.
-        Dim axN As String = UCCNCplugin.AxisAssignNames(a.Axis).Substring(0, 1)
-        Dim step_ As String = CurrentStepSize(plugin.myform)
+        Dim axisLetter As String = UCCNCplugin.AxisAssignNames(a.Axis).Substring(0, 1)
+        Dim stepSize As String = CurrentStepSize(plugin.myform)
         ' The sign is minus when exactly one of Reversed and invert is true. Example: Reversed
         ' False with invert True gives "−", and Reversed True with invert True gives "+".
-        Dim act As String = "Step jog " + axN + If(a.Reversed Xor invert, "−", "+") +
-                            If(step_.Length > 0, "  (" + step_ + ")", "")
-        Return act
+        Return "Step jog " + axisLetter + If(a.Reversed Xor invert, "−", "+") +
+               If(stepSize.Length > 0, "  (" + stepSize + ")", "")
     End Function
 
     ' The value of the selected jog-step slot, for the row annotations.

@@ -110,10 +110,10 @@ Friend NotInheritable Class QuickMenu
                 Dim nud As NumericUpDown = VelocityBox(f, item)
                 ' Held ticks pick the base step, and Big multiplies it by ten. For example, held
                 ' 10 with Big gives 5 * 10 = 50.
-                Dim [step] As Decimal = StepFor(held) * If(big, 10, 1)
+                Dim stepSize As Decimal = StepFor(held) * If(big, 10, 1)
                 ' NumericUpDown.Value throws when set outside Minimum..Maximum, so the sum is
                 ' clamped first. For example, 95 + 10 with a Maximum of 100 gives 100.
-                Dim newVal As Decimal = Math.Max(nud.Minimum, Math.Min(nud.Maximum, nud.Value + direction * [step]))
+                Dim newVal As Decimal = Math.Max(nud.Minimum, Math.Min(nud.Maximum, nud.Value + direction * stepSize))
                 nud.Value = newVal
                 ' If the item belongs to the active speed set, update the live
                 ' MaxVel box as well.
