@@ -39,8 +39,8 @@ Public Class StatusBarForm
     'ALARM CACHED TO DOWNSAMPLE GETMESSAGES
     Private mAlarmText As String = ""
     ''' <summary>
-    ''' TickCount of the last alarm read. Refresh_ compares against it so that AlarmText is called
-    ''' at most once per 500 ms.
+    ''' TickCount of the last alarm read. RefreshContent compares against it so that AlarmText is
+    ''' called at most once per 500 ms.
     ''' </summary>
     Private mAlarmAt As Integer
     Private mBackground As Color = Color.FromArgb(35, 35, 35)
@@ -125,7 +125,7 @@ Public Class StatusBarForm
         ' Clearing the signature forces relayout and repaint even if nothing changed while the bar
         ' was hidden.
         mSignature = ""
-        Refresh_()
+        RefreshContent()
         If Not Visible Then Show()
         TopMost = True
         mTick.Start()
@@ -147,7 +147,7 @@ Public Class StatusBarForm
             ' Exceptions from the rebuild are swallowed so they do not leave the timer tick.
             Try
                 mSignature = ""
-                Refresh_()
+                RefreshContent()
             Catch : End Try
         End If
         ' Repaint every tick while held so the countdown moves, and once more on the tick after
@@ -163,7 +163,7 @@ Public Class StatusBarForm
             SetWindowPos(Handle, HWND_TOPMOST, 0, 0, 0, 0, SWP_NOACTIVATE Or SWP_NOMOVE Or SWP_NOSIZE)
         End If
         Try
-            Refresh_()
+            RefreshContent()
             ' mFlash is not part of the signature, so a shown alarm needs its own repaint to
             ' flash.
             If mAlarmText.Length > 0 Then Invalidate()
@@ -173,7 +173,7 @@ Public Class StatusBarForm
     '===============
     ' CONTENT BUILD
     '===============
-    Private Sub Refresh_()
+    Private Sub RefreshContent()
         '------------------------
         ' REFRESH ALARM TEXT EVERY 500MS - DOWNSAMPLING THE GETMESSAGES API CALL
         '------------------------
@@ -457,9 +457,9 @@ Public Class StatusBarForm
                     ' Left edge: the origin moves to the bottom and the text rotates -90, reading
                     ' upward. Right edge: the origin moves to the right and the text rotates 90,
                     ' reading downward. Either way, layout x runs along the bar.
-                    g.TranslateTransform(0, CSng(ClientSize.Height)) : g.RotateTransform(-90)
+                    g.TranslateTransform(0, ClientSize.Height) : g.RotateTransform(-90)
                 Else
-                    g.TranslateTransform(CSng(ClientSize.Width), 0) : g.RotateTransform(90)
+                    g.TranslateTransform(ClientSize.Width, 0) : g.RotateTransform(90)
                 End If
             End If
             'Hold progress sweep drawn over the bar background
