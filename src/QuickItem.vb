@@ -4,7 +4,7 @@
 Friend NotInheritable Class QuickItem
     Friend ReadOnly Kind As QuickItemKind
     Friend ReadOnly SpeedSet As Integer ' the slot a SpeedSet item belongs to
-    Friend ReadOnly Stick As Integer ' the stick an AxisJog item belongs to
+    Friend ReadOnly Stick As Integer ' the stick a Velocity item belongs to
     Friend Label As String = ""
     Friend Value As String = ""
 

@@ -28,11 +28,11 @@ Friend Module SettingsBackupPicker
 
     ''' <summary>Adds every backup in settingsPath to the list under
     ''' tag (the settings path a restore will go back to) labelled label.</summary>
-    Friend Sub AddBackupItems(ByVal items As List(Of Xboxcontroller.BackupItem), ByVal settingsPath As String, ByVal tag As String, ByVal label As String)
+    Friend Sub AddBackupItems(ByVal items As List(Of BackupItem), ByVal settingsPath As String, ByVal tag As String, ByVal label As String)
         ' Items keep the order ListBackups returns them in, and the picker preselects the first
         ' one.
         For Each backup In SettingsFiles.ListBackups(settingsPath)
-            items.Add(New Xboxcontroller.BackupItem With {
+            items.Add(New BackupItem With {
                     .Path = backup,
                     .Tag = tag,
                     .Text = label & "  -  " & BackupStamp(backup)})
@@ -44,7 +44,7 @@ Friend Module SettingsBackupPicker
     ''' settings file it restores to), or Nothing if the user cancelled or there are no
     ''' backups.
     ''' </summary>
-    Friend Function PickBackup(ByVal owner As IWin32Window, ByVal title As String, ByVal items As List(Of Xboxcontroller.BackupItem)) As BackupItem
+    Friend Function PickBackup(ByVal owner As IWin32Window, ByVal title As String, ByVal items As List(Of BackupItem)) As BackupItem
         Using dlg As New Form With {.Text = title, .FormBorderStyle = FormBorderStyle.FixedDialog,
                                     .StartPosition = FormStartPosition.CenterParent, .MaximizeBox = False,
                                     .MinimizeBox = False, .ShowInTaskbar = False, .TopMost = True,

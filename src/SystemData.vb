@@ -448,16 +448,16 @@ Friend Module DefaultsFiles
         ' A defaults file that fails validation is treated the same as a missing one.
         If IsValidSettingsFile(defaultsPath) Then Return defaultsPath
 
-        Dim location As Assembly = GetType(DefaultsFiles).Assembly
+        Dim thisAssembly As Assembly = GetType(DefaultsFiles).Assembly
         ' This takes the first resource whose name ends with fileName, ignoring case, so the
         ' namespace prefix on resource names doesn't matter.
-        Dim resourceName As String = location.GetManifestResourceNames().FirstOrDefault(Function(n) n.EndsWith(fileName, StringComparison.OrdinalIgnoreCase))
+        Dim resourceName As String = thisAssembly.GetManifestResourceNames().FirstOrDefault(Function(n) n.EndsWith(fileName, StringComparison.OrdinalIgnoreCase))
         If resourceName Is Nothing Then Return Nothing
 
-        Dim tempFolder As String = Path.Combine(Path.GetTempPath(), location.GetName().Name & "_defaults")
+        Dim tempFolder As String = Path.Combine(Path.GetTempPath(), thisAssembly.GetName().Name & "_defaults")
         Directory.CreateDirectory(tempFolder)
         Dim seedPath As String = Path.Combine(tempFolder, fileName)
-        Using source As Stream = location.GetManifestResourceStream(resourceName)
+        Using source As Stream = thisAssembly.GetManifestResourceStream(resourceName)
             ' File.Create overwrites, so the temp copy is refreshed from the resource on every
             ' call. The resource itself is not validated.
             Using dest As FileStream = File.Create(seedPath)

@@ -259,7 +259,7 @@ NotSupported:
             If value < 0.0F Then
                 Return 0.0F
             End If
-            Return (If((value > 1.0F), 1.0F, value))
+            Return If(value > 1.0F, 1.0F, value)
         End Function
 
     End Module
